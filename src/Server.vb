@@ -69,7 +69,7 @@ Public Class SerialConnect
 		clientConnected = True
 		Try
 			Dim client = socket.EndAcceptTcpClient(ar)
-			serial.ReadExisting()
+			serial.DiscardInBuffer()
 
 			Dim startTime = Now
 			Dim str = client.GetStream
@@ -83,7 +83,7 @@ Public Class SerialConnect
 				Try
 					Do
 						Threading.Thread.Sleep(10)
-						size = serial.Read(buffer, 0, serial.BytesToRead)
+						size = If(serial.BytesToRead > 0, serial.Read(buffer, 0, serial.BytesToRead), 0)
 						str.Write(buffer, 0, size)
 						If str.DataAvailable Then
 							size = str.Read(buffer, 0, buffer.Length)
