@@ -50,7 +50,7 @@ Namespace TranslationLib
             Dim i As Integer = Sprachen.IndexOf(gespeichert, True)
             If i = -1 Then
                 Dim system As CultureInfo = CultureInfo.CurrentUICulture
-                If Not system.IsNeutralCulture AndAlso system.Parent IsNot CultureInfo.InvariantCulture Then system = system.Parent
+                If Not system.IsNeutralCulture Then system = system.Parent
                 i = Sprachen.IndexOf(system.EnglishName, True)
             End If
             If i = -1 Then Return "English"
