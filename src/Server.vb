@@ -67,8 +67,9 @@ Public Class SerialConnect
 		' this one ends.
 		Static buffer(4096) As Byte
 		clientConnected = True
+		Dim client As TcpClient = Nothing
 		Try
-			Dim client = socket.EndAcceptTcpClient(ar)
+			client = socket.EndAcceptTcpClient(ar)
 			serial.DiscardInBuffer()
 
 			Dim startTime = Now
@@ -106,7 +107,8 @@ Public Class SerialConnect
 				Exit Sub
 			End If
 		Finally
-
+			' Closes the client also when the session ends with an error other than IOException.
+			If client IsNot Nothing Then client.Close()
 		End Try
 		clientConnected = False
 		socket.BeginAcceptTcpClient(New AsyncCallback(AddressOf accept), serial)
