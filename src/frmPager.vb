@@ -58,8 +58,13 @@ Public Class frmPager
         End If
         cs.repeater = chkRepeater.Checked
         cs.COM = CStr(cmbCom.SelectedItem)
-        ' CInt throws for non-numeric text before the worker starts.
-        cs.systemID = CInt(txtRestaurantId.Text)
+        ' An ID that is not a number leaves the status at not connected, as other errors do.
+        Try
+            cs.systemID = CInt(txtRestaurantId.Text)
+        Catch ex As Exception
+            serialConnected(False)
+            Return
+        End Try
         sw.RunWorkerAsync(cs)
 
         ' The form stays disabled until Reset_RunWorkerCompleted, so a second reset cannot start

@@ -103,6 +103,21 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub SetWithNonNumericSystemIdGivesNotConnected()
+        Dim form = Open()
+        Try
+            Find(Of ComboBox)(form, "cmbCom").SelectedItem = "COM1"
+            Find(Of TextBox)(form, "txtRestaurantId").Text = "abc"
+            ' Set is enabled only by a valid licence code, so the test begins behind it.
+            GetType(frmPager).GetMethod("ResetSerial", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, Nothing)
+            Assert.True(form.Enabled)
+            Assert.Equal(Drawing.Color.Red, Find(Of Label)(form, "lblStatus").ForeColor)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub StationTypeSwitchesRepeaterBox()
         Dim form = Open()
         Try
