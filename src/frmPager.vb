@@ -225,10 +225,10 @@ Public Class frmPager
         Dim info As New ProcessStartInfo("sc", "create PagerService binpath= """ & Application.StartupPath & "\PagerService.exe"" start= auto DisplayName= PagerService")
         info.CreateNoWindow = True
         info.WindowStyle = ProcessWindowStyle.Hidden
-        Process.Start(info)
-        ' Process.Start does not wait for sc to finish, so there is a short pause before the
-        ' service status is read again.
-        Threading.Thread.Sleep(300)
+        prc = Process.Start(info)
+        ' The service status is read again once sc has finished.
+        prc.WaitForExit()
+        prc.Dispose()
         pagerService.Refresh()
         PauseService()
     End Sub
@@ -242,12 +242,16 @@ Public Class frmPager
             Dim info As New ProcessStartInfo("sc", "delete PagerService")
             info.CreateNoWindow = True
             info.WindowStyle = ProcessWindowStyle.Hidden
-            Process.Start(info)
-            Threading.Thread.Sleep(300)
+            prc = Process.Start(info)
+            prc.WaitForExit()
+            prc.Dispose()
 
             pagerService.Refresh()
             PauseService()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            pagerService.Refresh()
+            PauseService()
         End Try
     End Sub
 
