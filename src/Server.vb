@@ -3,7 +3,7 @@ Imports System.Net
 
 Public Class SerialConnect
 	Dim serial As IO.Ports.SerialPort
-	Dim socket As New TcpListener(IPAddress.Loopback, 58623)
+	Dim listener As New TcpListener(IPAddress.Loopback, 58623)
 	Dim clientConnected As Boolean
 	Public Sub Reset(ByVal settings As ConnectSettings)
 		' Wait for an open client session to finish before the port is closed and reopened.
@@ -20,7 +20,7 @@ Public Class SerialConnect
 		serial.Write("RESET" & vbCrLf)
 		Dim startTime = Now
 		serial.ReadTimeout = 3000
-		Dim l As String, target As String
+		Dim line As String, target As String
 		If settings.station = PagerStationTyp.TX74C232 Then
 			target = "Ready"
 		Else
@@ -28,8 +28,8 @@ Public Class SerialConnect
 		End If
 		Try
 			Do
-				l = serial.ReadLine
-				If l.Trim.StartsWith(target) Then Exit Do
+				line = serial.ReadLine
+				If line.Trim.StartsWith(target) Then Exit Do
 			Loop While Now.Subtract(startTime).TotalSeconds < 10
 		Catch ex As TimeoutException
 			' A timeout sets startTime to DateTime.MinValue, so the check below sees far over 10
@@ -53,11 +53,11 @@ Public Class SerialConnect
 		serial.Write("RID," & CStr(settings.systemID) & vbCrLf)
 		Threading.Thread.Sleep(1200)
 		serial.DiscardInBuffer()
-		socket.Start()
-		socket.BeginAcceptTcpClient(New AsyncCallback(AddressOf accept), serial)
+		listener.Start()
+		listener.BeginAcceptTcpClient(New AsyncCallback(AddressOf accept), serial)
 	End Sub
 	Public Sub disconnect()
-		socket.Stop()
+		listener.Stop()
 		If serial Is Nothing Then Exit Sub
 		serial.Close()
 	End Sub
@@ -69,25 +69,25 @@ Public Class SerialConnect
 		clientConnected = True
 		Dim client As TcpClient = Nothing
 		Try
-			client = socket.EndAcceptTcpClient(ar)
+			client = listener.EndAcceptTcpClient(ar)
 			serial.DiscardInBuffer()
 
 			Dim startTime = Now
-			Dim str = client.GetStream
+			Dim stream = client.GetStream
 			Do
 				Threading.Thread.Sleep(10)
-				If str.DataAvailable Then Exit Do
+				If stream.DataAvailable Then Exit Do
 			Loop While (Now.Subtract(startTime).TotalSeconds < 5)
-			If str.DataAvailable Then
-				Dim size As Integer = str.Read(buffer, 0, buffer.Length)
+			If stream.DataAvailable Then
+				Dim size As Integer = stream.Read(buffer, 0, buffer.Length)
 				serial.Write(buffer, 0, size)
 				Try
 					Do
 						Threading.Thread.Sleep(10)
 						size = If(serial.BytesToRead > 0, serial.Read(buffer, 0, serial.BytesToRead), 0)
-						str.Write(buffer, 0, size)
-						If str.DataAvailable Then
-							size = str.Read(buffer, 0, buffer.Length)
+						stream.Write(buffer, 0, size)
+						If stream.DataAvailable Then
+							size = stream.Read(buffer, 0, buffer.Length)
 							serial.Write(buffer, 0, size)
 						End If
 					Loop While (Now.Subtract(startTime).TotalSeconds < 60)
@@ -102,16 +102,13 @@ Public Class SerialConnect
 			clientConnected = False
 			' Once disconnect has stopped the listener, the accept fails; return without queuing
 			' another one. Otherwise fall through and keep listening.
-			If socket.Server.IsBound Then
-			Else
-				Exit Sub
-			End If
+			If Not listener.Server.IsBound Then Exit Sub
 		Finally
 			' Closes the client also when the session ends with an error other than IOException.
 			If client IsNot Nothing Then client.Close()
 		End Try
 		clientConnected = False
-		socket.BeginAcceptTcpClient(New AsyncCallback(AddressOf accept), serial)
+		listener.BeginAcceptTcpClient(New AsyncCallback(AddressOf accept), serial)
 	End Sub
 End Class
 Class NoStationException : Inherits Exception : End Class
