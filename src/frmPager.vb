@@ -6,8 +6,8 @@ Imports System.IO.Ports
 
 Public Class frmPager
     Private serial As SerialConnect
-    Private settingsFile As String = Path.Combine(Application.StartupPath, "settings.txt")
-    Private settings As New SettingsFile(settingsFile)
+    Private settingsPath As String = Path.Combine(Application.StartupPath, "settings.txt")
+    Private settings As New SettingsFile(settingsPath)
     Private translate As clsÜbersetzen
     Public Const xamppDataPfad As String = "c:\xampp\htdocs\data\"
 
@@ -16,7 +16,7 @@ Public Class frmPager
         Try
             ' Status throws InvalidOperationException when the service is not installed. The
             ' exception is swallowed so that closing the form still goes ahead.
-            If pagerService.Status = ServiceProcess.ServiceControllerStatus.Paused Then
+            If pagerService.Status = ServiceControllerStatus.Paused Then
                 pagerService.Continue()
             Else
                 pagerService.Start()
@@ -34,7 +34,7 @@ Public Class frmPager
         cmbCom.SelectedIndex = cmbCom.Items.IndexOf(settings.GetString("serial/portName", ""))
         chkRepeater.Checked = settings.GetBoolean("serial/repeater", True)
         txtRestaurantId.Text = settings.GetString("serial/rid", "0")
-        optOEMTX.Checked = settings.GetInteger("serial/station", 0) = 1
+        optOEMTX.Checked = settings.GetInteger("serial/station", PagerStationTyp.TX74C232) = PagerStationTyp.OEMTX
         ' cmdOk is enabled only after a valid licence code, so a connection is tried automatically
         ' only when the code is valid.
         If cmdOk.Enabled Then
@@ -45,10 +45,10 @@ Public Class frmPager
     Private Sub ResetSerial()
         If cmbCom.SelectedItem Is Nothing Then Return
 
-        Dim sw As New System.ComponentModel.BackgroundWorker()
-        sw.WorkerSupportsCancellation = False
-        AddHandler sw.DoWork, AddressOf Reset_DoWork
-        AddHandler sw.RunWorkerCompleted, AddressOf Reset_RunWorkerCompleted
+        Dim worker As New System.ComponentModel.BackgroundWorker()
+        worker.WorkerSupportsCancellation = False
+        AddHandler worker.DoWork, AddressOf Reset_DoWork
+        AddHandler worker.RunWorkerCompleted, AddressOf Reset_RunWorkerCompleted
 
         Dim cs As New ConnectSettings()
         If opt74c232.Checked Then
@@ -65,7 +65,7 @@ Public Class frmPager
             serialConnected(False)
             Return
         End Try
-        sw.RunWorkerAsync(cs)
+        worker.RunWorkerAsync(cs)
 
         ' The form stays disabled until Reset_RunWorkerCompleted, so a second reset cannot start
         ' while the first one is running.
@@ -98,7 +98,7 @@ Public Class frmPager
             settings.PutBoolean("serial/repeater", cs.repeater)
             settings.PutString("serial/rid", CStr(cs.systemID))
             settings.PutInteger("serial/station", CInt(cs.station))
-            settings.Save(settingsFile)
+            settings.Save(settingsPath)
             File.WriteAllText(xamppDataPfad & "systemID.txt", CStr(cs.systemID))
             File.WriteAllText(xamppDataPfad & "pagerStation.txt", CStr(CInt(cs.station)))
         End If
@@ -199,7 +199,7 @@ Public Class frmPager
             translate.Load(translate.Sprachen(cmbSprache.SelectedIndex).EnglishName)
             translate.ÜbersetzeControl(Me)
             settings.PutString("language", translate.AktuelleSprache)
-            settings.Save(settingsFile)
+            settings.Save(settingsPath)
         End If
     End Sub
 
@@ -210,22 +210,21 @@ Public Class frmPager
             cmdOk.Enabled = True
             picCodeStatus.Image = My.Resources.ok
             settings.PutString("code", txtCode.Text)
-            settings.Save(settingsFile)
+            settings.Save(settingsPath)
             File.WriteAllText(xamppDataPfad & "userCount.txt", CStr(userCount))
         Else
             cmdOk.Enabled = False
             picCodeStatus.Image = My.Resources.critical
-            File.Delete(System.IO.Path.Combine(xamppDataPfad, "pager.txt"))
+            File.Delete(Path.Combine(xamppDataPfad, "pager.txt"))
         End If
     End Sub
 
     Private Sub InstallService_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InstallService.Click
-        Dim prc As New Process()
         ' sc needs a space after each "option=" for the value to be read.
         Dim info As New ProcessStartInfo("sc", "create PagerService binpath= """ & Application.StartupPath & "\PagerService.exe"" start= auto DisplayName= PagerService")
         info.CreateNoWindow = True
         info.WindowStyle = ProcessWindowStyle.Hidden
-        prc = Process.Start(info)
+        Dim prc As Process = Process.Start(info)
         ' The service status is read again once sc has finished.
         prc.WaitForExit()
         prc.Dispose()
@@ -238,11 +237,10 @@ Public Class frmPager
         Try
             If pagerService.Status <> ServiceControllerStatus.Stopped Then pagerService.Stop()
             pagerService.WaitForStatus(ServiceControllerStatus.Stopped)
-            Dim prc As New Process()
             Dim info As New ProcessStartInfo("sc", "delete PagerService")
             info.CreateNoWindow = True
             info.WindowStyle = ProcessWindowStyle.Hidden
-            prc = Process.Start(info)
+            Dim prc As Process = Process.Start(info)
             prc.WaitForExit()
             prc.Dispose()
 
